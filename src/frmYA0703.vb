@@ -1099,8 +1099,9 @@ Public Class frmYA0703
         Dim objSerializer As New System.Xml.Serialization.XmlSerializer(GetType(XmlData))
         ' Any error while deserializing or converting the items shows a message and ends the
         ' program.
-        Dim strmXML As New System.IO.StreamReader(strMyFILE_NAME, System.Text.Encoding.Default)
+        Dim strmXML As System.IO.StreamReader = Nothing
         Try
+            strmXML = New System.IO.StreamReader(strMyFILE_NAME, System.Text.Encoding.Default)
 
             'デシリアライズする
             mXml画面定義 = CType(objSerializer.Deserialize(strmXML), XmlData)
@@ -1114,7 +1115,7 @@ Public Class frmYA0703
 
         Catch ex As Exception
             'MessageBox表示
-            strmXML.Close()
+            If strmXML IsNot Nothing Then strmXML.Close()
             Dim strMsg As String = "運用設定情報の取得エラー" + vbNewLine + "プログラムを終了します"
             MessageBox.Show( _
                 strMsg, _

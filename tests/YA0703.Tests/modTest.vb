@@ -12,10 +12,7 @@ Module modTest
 
     ' DB の伝票と採番を空にし、共通設定を元に戻して単独起動する
     Public Function fncStart() As frmYA0703
-        For Each strXml As String In IO.Directory.GetFiles(IO.Path.Combine(gstrAPL_PATH, "INI"))
-            If Not mdicXml.ContainsKey(strXml) Then mdicXml(strXml) = IO.File.ReadAllText(strXml)
-            IO.File.WriteAllText(strXml, mdicXml(strXml))
-        Next
+        subRestoreIni()
         subSQL("DELETE FROM tnatz; UPDATE saiban SET no = 0; DELETE FROM setmf WHERE cd >= 7700 AND cd < 7800;" & _
                " DELETE FROM syohn WHERE cd >= 7700 AND cd < 7800")
         glstMsg.Clear()
@@ -36,6 +33,15 @@ Module modTest
     Public Sub subClose()
         If gfrm IsNot Nothing AndAlso Not gfrm.IsDisposed Then gfrm.Close() : gfrm.Dispose()
         subPump()
+        subRestoreIni()
+    End Sub
+
+    ' 設定ファイル (INI) をテスト開始時の内容に戻す
+    Private Sub subRestoreIni()
+        For Each strXml As String In IO.Directory.GetFiles(IO.Path.Combine(gstrAPL_PATH, "INI"))
+            If Not mdicXml.ContainsKey(strXml) Then mdicXml(strXml) = IO.File.ReadAllText(strXml)
+            IO.File.WriteAllText(strXml, mdicXml(strXml))
+        Next
     End Sub
 
     Public Sub subPump(Optional ByVal intMs As Integer = 150)

@@ -58,7 +58,7 @@ Namespace cntFkeyPanel
             Controls.Add(mlblMsg)
             For i As Integer = 0 To 11
                 Dim x As Integer = 4 + i * 82 + (i \ 4) * 14
-                mlblF(i) = New Label With {.Location = New Point(x, 26), .Size = New Size(76, 14), .TextAlign = ContentAlignment.MiddleCenter}
+                mlblF(i) = New Label With {.Location = New Point(x, 24), .Size = New Size(76, 16), .TextAlign = ContentAlignment.MiddleCenter}
                 mbtnF(i) = New FButton With {.mintSlot = i, .Location = New Point(x, 40), .Size = New Size(76, 56), .TabStop = False,
                                              .UseVisualStyleBackColor = False}
                 Controls.Add(mlblF(i))

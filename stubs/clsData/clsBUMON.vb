@@ -1,5 +1,4 @@
 ' 代替部品 (stand-in): 部門マスター (BUMON) の読込み — replaces the maker's clsBUMON library, not the original code.
-Imports Npgsql
 
 Namespace clsBUMON
     Public Class mclsBUMON

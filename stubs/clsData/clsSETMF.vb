@@ -1,5 +1,4 @@
 ' 代替部品 (stand-in): セット構成マスター (SETMF) の読込み — replaces the maker's clsSETMF library, not the original code.
-Imports Npgsql
 
 Namespace clsSETMF
     Public Class mclsSETMF

@@ -1,5 +1,4 @@
 ' 代替部品 (stand-in): 商品マスター (SYOHN) の読込み — replaces the maker's clsSYOHN library, not the original code.
-Imports Npgsql
 
 Namespace clsSYOHN
     Public Class mclsSYOHN

@@ -1,5 +1,4 @@
 ' 代替部品 (stand-in): 担当者マスター (TANTO) の読込み — replaces the maker's clsTANTO library, not the original code.
-Imports Npgsql
 
 Namespace clsTANTO
     Public Class mclsTANTO

@@ -1,5 +1,4 @@
 ' 代替部品 (stand-in): 棚卸データ (TNATZ) の読み書き — replaces the maker's clsTNAT library, not the original code.
-Imports Npgsql
 
 Namespace clsTNAT
     Public Class ClsTNAT
@@ -125,7 +124,7 @@ Namespace clsTNAT
                 If intSEQ <= 0 Then intSEQ = CInt(fncCmd(mcnn, "SELECT COALESCE(MAX(seq), 0) + 1 FROM tnatz WHERE " & KEY5, fncKey()).ExecuteScalar())
                 mudtKey.intSEQ = intSEQ
                 For i = 1 To mintM_udt_Max
-                    If mudtM(i).intchkDelete = 0 AndAlso mudtM(i).lngJAN <> 0 Then subInsert(mudtM(i))
+                    If mudtM(i).intchkDelete = 0 Then subInsert(mudtM(i))
                 Next
                 For i = 1 To mintMB_udt_Max
                     subInsert(mudtMB(i))

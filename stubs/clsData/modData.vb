@@ -1,5 +1,4 @@
 ' 代替部品 (stand-in): データ部品の共通処理 — helper of the stand-ins for the maker's data libraries, not the original code.
-Imports Npgsql
 
 Friend Module modData
     ' SQL に値 @p0, @p1 … を付けたコマンド

@@ -204,9 +204,9 @@ Public Class JobTests
         fncInvoke(frm, "cboTanto_SelectionChangeCommitted", frm.cboTanto, EventArgs.Empty)
         Assert.Equal("2", frm.txtTanto.Text)
         Assert.Equal("佐藤 花子", frm.lblTantoNM.Text)
-        frm.txtTenpo.Text = "1"
+        frm.txtTenpo.Text = "9"
         fncInvoke(frm, "txtTenpo_Validated", frm.txtTenpo, EventArgs.Empty)
-        Assert.Equal("本店", frm.lblTenpoNM.Text)
+        Assert.Equal("未登録", frm.lblTenpoNM.Text)
     End Sub
 
     <Fact> Public Sub J14_カレンダーで日付を選ぶ()
@@ -238,8 +238,12 @@ Public Class JobTests
         subKey(frm, Keys.ShiftKey)
         Assert.Contains(frm.CntFP.Controls.OfType(Of Control).SelectMany(Function(c) c.Controls.OfType(Of Control).Concat({c})), Function(c) c.Visible AndAlso c.Text = "担当者")
         fncInvoke(frm, "OnKeyUp", New KeyEventArgs(Keys.ShiftKey))
-        fncInvoke(frm, "KeyControl_GotFocus", frm.txtTana, EventArgs.Empty)
+        frm.ActiveControl = frm.txtTana
         Assert.Equal("棚番号を入力して下さい。", frm.CntFP.mcntFPstrMsg)
+        subKey(frm, Keys.Down)
+        Assert.Same(frm.txtTanmatu, frm.ActiveControl)
+        subKey(frm, Keys.Up)
+        Assert.Same(frm.txtTana, frm.ActiveControl)
         subHeader()
         subLine(0, "4901234567894", "3")
         frm.mrsMEISAI.ActivePosition = New GrapeCity.Win.ElTabelle.MPosition(0, 9, 0)

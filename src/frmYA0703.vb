@@ -1097,7 +1097,7 @@ Public Class frmYA0703
         '設定ファイルより必要な項目を読み込む
         'ファイルのオープン
         Dim objSerializer As New System.Xml.Serialization.XmlSerializer(GetType(XmlData))
-        ' Any error while deserializing or converting the items shows a message and ends the
+        ' Any error while opening, deserializing or converting the items shows a message and ends the
         ' program.
         Dim strmXML As System.IO.StreamReader = Nothing
         Try

@@ -4,7 +4,7 @@ Imports System.Reflection
 Module modTest
     Public gfrm As frmYA0703
     Public glstMsg As New List(Of String)                              ' 表示されたメッセージ
-    Public gstrMsgButton As String = ""                                ' 押すボタン ("" なら最初のボタン)
+    Public gstrMsgButton As String = ""                                ' 押すボタン (無ければ最初のボタン)
     Public gdicAnswer As New Dictionary(Of Type, Action(Of Form))      ' ダイアログ型ごとの応答
     Private mtmr As Timer
     Private mdicXml As New Dictionary(Of String, String)               ' 設定ファイルの元の内容
@@ -58,7 +58,8 @@ Module modTest
             If Not f.Visible Then Continue For
             If f.GetType().Name = "MessageBoxForm" Then
                 glstMsg.Add(CStr(f.GetType().GetField("msgbox_text", mflg).GetValue(f)))
-                Dim btn As Button = f.Controls.OfType(Of Button).FirstOrDefault(Function(b) gstrMsgButton = "" OrElse b.Text = gstrMsgButton)
+                Dim btns As List(Of Button) = f.Controls.OfType(Of Button).ToList()
+                Dim btn As Button = If(btns.FirstOrDefault(Function(b) b.Text = gstrMsgButton), btns.First())
                 btn.PerformClick()
             ElseIf gdicAnswer.ContainsKey(f.GetType()) Then
                 Try

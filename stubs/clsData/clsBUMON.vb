@@ -18,14 +18,7 @@ Namespace clsBUMON
 
         ' mudtBUMON(0) の会社・コードで読込み
         Public Function fnc部門_get() As Boolean
-            Try
-                Dim lst = fncSelect(Of Data)(mcnn, "bumon WHERE kaisya=@p0 AND cd=@p1", 4, mudtBUMON(0).mintKAISYA, mudtBUMON(0).mintCD)
-                If lst.Count = 0 Then Return False
-                mudtBUMON(0) = lst(0)
-                Return True
-            Catch
-                Return False
-            End Try
+            Return fncSelect1(mcnn, "bumon WHERE kaisya=@p0 AND cd=@p1", 4, mudtBUMON(0), mudtBUMON(0).mintKAISYA, mudtBUMON(0).mintCD)
         End Function
     End Class
 End Namespace

@@ -26,15 +26,8 @@ Namespace clsSYOHN
 
         ' mudtSYOHN(0) の会社・店舗・コードで読込み
         Public Function fnc商品_get() As Boolean
-            Try
-                Dim udt = mudtSYOHN(0)
-                Dim lst = fncSelect(Of Data)(mcnn, "syohn WHERE kaisya=@p0 AND tenpo=@p1 AND cd=@p2", 4, udt.mintKAISYA, udt.mintTENPO, udt.mlngCD)
-                If lst.Count = 0 Then Return False
-                mudtSYOHN(0) = lst(0)
-                Return True
-            Catch
-                Return False
-            End Try
+            Dim udt = mudtSYOHN(0)
+            Return fncSelect1(mcnn, "syohn WHERE kaisya=@p0 AND tenpo=@p1 AND cd=@p2", 4, mudtSYOHN(0), udt.mintKAISYA, udt.mintTENPO, udt.mlngCD)
         End Function
 
         Public Sub sub商品_Clear_All()

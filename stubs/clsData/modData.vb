@@ -30,4 +30,16 @@ Friend Module modData
         End Using
         Return lst
     End Function
+
+    ' 1 件を udt へ読込み (無い時・エラー時は False、udt はそのまま)
+    Friend Function fncSelect1(Of T As Structure)(ByVal cnn As NpgsqlConnection, ByVal strFrom As String, ByVal intCut As Integer, ByRef udt As T, ByVal ParamArray prm() As Object) As Boolean
+        Try
+            Dim lst As List(Of T) = fncSelect(Of T)(cnn, strFrom, intCut, prm)
+            If lst.Count = 0 Then Return False
+            udt = lst(0)
+            Return True
+        Catch
+            Return False
+        End Try
+    End Function
 End Module

@@ -2387,7 +2387,7 @@ Public Class frmYA0703
                 udtKind2.intSTIME = udtM.intSTIME
 
                 udtKind2.intTANA = udtM.intTANA
-                udtKind2.lngTANTO = gobjTNATZ.mlngTANTO
+                udtKind2.lngTANTO = fncCheck_CLng(txtTanto.Text)
 
                 udtKind2.intSIIRE = gobjSYOHN.mudtSYOHN(0).mintSIIRE
                 udtKind2.intMAKER = gobjSYOHN.mudtSYOHN(0).mintMAKER

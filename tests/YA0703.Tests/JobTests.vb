@@ -85,6 +85,7 @@ Public Class JobTests
         Assert.Equal("伝票番号 :   1 を新規登録しました。", frm.CntFP.mcntFPstrMsg)
         Assert.Equal(CLng(Format(Today, "yyyyMMdd")), CLng(subSQL("SELECT sdate FROM tnatz WHERE bgyo = 1")))
         Assert.Equal("1001:3:0 4901234567801:3:2 4901234567894:6:1", subSQL("SELECT string_agg(jan || ':' || kosu::int || ':' || bgyo, ' ' ORDER BY jan) FROM tnatz WHERE denp = 1 AND stime = 134500"))
+        Assert.Equal("1", subSQL("SELECT string_agg(DISTINCT tanto::text, ' ') FROM tnatz WHERE denp = 1"))   ' 構成商品の行も伝票の担当者
         Assert.Equal(0, frm.mrsMEISAI.MaxMRows)
         Assert.Equal("", frm.txtDenp.Text)
         Assert.True(frm.txtTenpo.Enabled)

@@ -141,7 +141,8 @@ Public Class frmYA0703
         mblnModeASP = False
         Dim objInfo As System.Diagnostics.FileVersionInfo = System.Diagnostics.FileVersionInfo.GetVersionInfo( _
                                                                     gstrAPL_PATH & "\clsCommDB.dll")
-        If Val(objInfo.ProductVersion.Replace(".", "")) >= 2050 Then
+        If New Version(objInfo.ProductMajorPart, objInfo.ProductMinorPart, _
+                       objInfo.ProductBuildPart, objInfo.ProductPrivatePart) >= New Version(2, 0, 5, 0) Then
             If gobjCommDB.gintSYS_TYPE = 1 Then
                 mblnModeASP = True
             End If
@@ -1811,9 +1812,8 @@ Public Class frmYA0703
         If e.MoveStatus <> MoveStatus.ArrowKeyDownIsPressed _
             AndAlso e.MoveStatus <> MoveStatus.ArrowKeyUpIsPressed Then
             ' The flag is True for every move except Up and Down arrows. Passed as bln矢印key, True
-            ' lets an unchanged product code skip the lookup and lets unchanged prices skip
-            ' recalculation. Up and Down moves therefore re-run the lookup and the price
-            ' calculation.
+            ' lets unchanged prices skip recalculation. Up and Down moves therefore re-run the
+            ' price calculation.
             blnゼロModify = True
         End If
 
@@ -1903,12 +1903,10 @@ Public Class frmYA0703
                 ElseIf Not fncCheckJAN_Tool(mrsMEISAI.ActiveCell.Text, mblnChk_Cancel) Then
                     Return False
                 ElseIf gudtMeisai(intMRow + 1).lngJAN = CLng(mrsMEISAI.ActiveCell.Text) Then
-                    ' True only for moves other than Up and Down, see LeaveCell; an unchanged code
-                    ' then keeps the line as it is.
-                    If bln矢印key = True Then
-                        ' 変わっていない
-                        Return True
-                    End If
+                    ' An unchanged code keeps the line as it is on every move, so edited prices
+                    ' stay.
+                    ' 変わっていない
+                    Return True
                 End If
                 ' The lookup replaces product data on the line but keeps its quantity; the totals
                 ' are recomputed from the new prices.
@@ -2226,7 +2224,7 @@ Public Class frmYA0703
             mrsMEISAI(ii, "SIZE_A").Value = gudtMeisai(intIndex).strSIZENAME
             mrsMEISAI(ii, "COLOR").Value = gudtMeisai(intIndex).strCOLONAME
 
-            mrsMEISAI(ii, "ITEM").Value = fncGetNM_MyTable(gdtbBUMON, gobjSYOHN.mudtSYOHN(0).mintBUMON)
+            mrsMEISAI(ii, "ITEM").Value = fncGetNM_MyTable(gdtbBUMON, gudtMeisai(intIndex).intBUMON)
 
             mrsMEISAI(ii, "KOSU").Value = gudtMeisai(intIndex).decKOSU
             mrsMEISAI(ii, "DKIN").Value = gudtMeisai(intIndex).decDKIN
@@ -2395,6 +2393,13 @@ Public Class frmYA0703
                 udtKind2.lngJAN = gobjSETMF.mudtSETMF(i).mlngJAN
                 udtKind2.intITAK = gobjSYOHN.mudtSYOHN(0).mintITAK
                 udtKind2.intTAXKUBN = gobjSYOHN.mudtSYOHN(0).mintSIRTAX
+                '　消費税区分が「部門マスター依存」の場合、部門マスター参照
+                If udtKind2.intTAXKUBN = 9 Then
+                    ReDim gobjBumon.mudtBUMON(0)
+                    gobjBumon.mudtBUMON(0).mintKAISYA = gintIni会社
+                    gobjBumon.mudtBUMON(0).mintCD = udtKind2.intBUMON
+                    If gobjBumon.fnc部門_get Then udtKind2.intTAXKUBN = gobjBumon.mudtBUMON(0).mintSIRTAX
+                End If
                 ' 数量は個数をかけ算
                 udtKind2.decKOSU = gobjSETMF.mudtSETMF(i).mdecKOSU * udtM.decKOSU
                 ' Unit prices come from the set master entry, not from the component's product

@@ -56,6 +56,9 @@ Public Class JobTests
         subCell(0, "UKIN", "2000")
         Assert.Equal(2200D, gudtMeisai(1).decUKINS)          ' 税区分 9 → 部門の 1: 税込計算
         Assert.Equal(6600D, gudtMeisai(1).decUKEIS)
+        mrs.ActivePosition = New GrapeCity.Win.ElTabelle.MPosition(0, 0, 0)
+        fncInvoke(mrs, "fncKey", Keys.Down)                   ' 変えていない商品コードを矢印で離れても
+        Assert.Equal(2000D, CDec(mrs(0, "UKIN").Value))       ' 入力した上代は残る
         subCell(1, "JAN", "5555")                             ' 部門が未登録の商品
         Assert.Equal(gstrMsg部門未登録, glstMsg.Last)
         Assert.Equal(1, mrs.ActiveMRowIndex)

@@ -1,4 +1,4 @@
-' 仕事 (shared/JOBS.md J1～J16) ごとのテスト: 起動と同じく画面を作り、テスト用DBに対して画面の操作・ハンドラーで動かす。
+' 仕事ごとのテスト: 起動と同じく画面を作り、テスト用DBに対して画面の操作・ハンドラーで動かす。
 Public Class JobTests
     Implements IDisposable
 
@@ -6,7 +6,7 @@ Public Class JobTests
         subClose()
     End Sub
 
-    <Fact> Public Sub J01_起動で設定とマスターを読み新規モードになる()
+    <Fact> Public Sub 起動で設定とマスターを読み新規モードになる()
         Dim frm As frmYA0703 = fncStart()
         Assert.Equal("棚卸 入力", frm.CntHP.mcntHP_NAME(0))
         Assert.Equal("棚卸入力", frm.CntHP.mcntHP_NAME(1))
@@ -25,7 +25,7 @@ Public Class JobTests
         Assert.False(frm.CntFP.mcntFPintF_FUNC(12))
     End Sub
 
-    <Fact> Public Sub J02_伝票ヘッダーのEnterで採番し明細入力へ()
+    <Fact> Public Sub 伝票ヘッダーのEnterで採番し明細入力へ()
         Dim frm As frmYA0703 = fncStart()
         subHeader()
         Assert.Equal("1", frm.txtDenp.Text)
@@ -38,7 +38,7 @@ Public Class JobTests
         Assert.Empty(glstMsg)
     End Sub
 
-    <Fact> Public Sub J03_明細入力で商品を引き新しい入力行と数量計()
+    <Fact> Public Sub 明細入力で商品を引き新しい入力行と数量計()
         Dim frm As frmYA0703 = fncStart()
         subHeader()
         subLine(0, "4901234567894", "3")
@@ -66,7 +66,7 @@ Public Class JobTests
         Assert.Equal(2, mrs.MaxMRows)
     End Sub
 
-    <Fact> Public Sub J04_取消チェックの行は数量計と登録から外れる()
+    <Fact> Public Sub 取消チェックの行は数量計と登録から外れる()
         Dim frm As frmYA0703 = fncStart()
         subHeader()
         subLine(0, "4901234567894", "3")
@@ -76,25 +76,25 @@ Public Class JobTests
         Assert.Equal("3", frm.lblTkosu.Text)
         Assert.Equal(1, gudtMeisai(2).intchkDelete)
         subKey(frm, Keys.F12)
-        Assert.Equal(1L, CLng(subSQL("SELECT count(*) FROM tnatz")))      ' セットも展開されない
+        Assert.Equal(1L, CLng(fncSQL("SELECT count(*) FROM tnatz")))      ' セットも展開されない
     End Sub
 
-    <Fact> Public Sub J05_実行でセットを展開して新規登録し画面を戻す()
+    <Fact> Public Sub 実行でセットを展開して新規登録し画面を戻す()
         Dim frm As frmYA0703 = fncStart()
         gblnIni実行chk = True
         gstrMsgButton = "Yes"
         subNewSlip("", "1001", "3")
         Assert.Contains("新規登録処理", glstMsg.Single())
         Assert.Equal("伝票番号 :   1 を新規登録しました。", frm.CntFP.mcntFPstrMsg)
-        Assert.Equal(CLng(Format(Today, "yyyyMMdd")), CLng(subSQL("SELECT sdate FROM tnatz WHERE bgyo = 1")))
-        Assert.Equal("1001:3:0 4901234567801:3:2 4901234567894:6:1", subSQL("SELECT string_agg(jan || ':' || kosu::int || ':' || bgyo, ' ' ORDER BY jan) FROM tnatz WHERE denp = 1 AND stime = 134500"))
-        Assert.Equal("1", subSQL("SELECT string_agg(DISTINCT tanto::text, ' ') FROM tnatz WHERE denp = 1"))   ' 構成商品の行も伝票の担当者
+        Assert.Equal(CLng(Format(Today, "yyyyMMdd")), CLng(fncSQL("SELECT sdate FROM tnatz WHERE bgyo = 1")))
+        Assert.Equal("1001:3:0 4901234567801:3:2 4901234567894:6:1", fncSQL("SELECT string_agg(jan || ':' || kosu::int || ':' || bgyo, ' ' ORDER BY jan) FROM tnatz WHERE denp = 1 AND stime = 134500"))
+        Assert.Equal("1", fncSQL("SELECT string_agg(DISTINCT tanto::text, ' ') FROM tnatz WHERE denp = 1"))   ' 構成商品の行も伝票の担当者
         Assert.Equal(0, frm.mrsMEISAI.MaxMRows)
         Assert.Equal("", frm.txtDenp.Text)
         Assert.True(frm.txtTenpo.Enabled)
     End Sub
 
-    <Fact> Public Sub J06_変更で伝票を読み明細を更新する()
+    <Fact> Public Sub 変更で伝票を読み明細を更新する()
         Dim frm As frmYA0703 = fncStart()
         subNewSlip("5", "4901234567894", "3", "4901234567801", "1")
         subKey(frm, Keys.F7)
@@ -108,10 +108,10 @@ Public Class JobTests
         subLine(2, "4901234567818", "2")
         subKey(frm, Keys.F12)
         Assert.Equal("伝票番号 :   5 を変更登録しました。", frm.CntFP.mcntFPstrMsg)
-        Assert.Equal("4901234567801:4 4901234567818:2 4901234567894:3", subSQL("SELECT string_agg(jan || ':' || kosu::int, ' ' ORDER BY jan) FROM tnatz WHERE denp = 5 AND seq = 1"))
+        Assert.Equal("4901234567801:4 4901234567818:2 4901234567894:3", fncSQL("SELECT string_agg(jan || ':' || kosu::int, ' ' ORDER BY jan) FROM tnatz WHERE denp = 5 AND seq = 1"))
     End Sub
 
-    <Fact> Public Sub J07_削除で伝票を読み実行で消す()
+    <Fact> Public Sub 削除で伝票を読み実行で消す()
         Dim frm As frmYA0703 = fncStart()
         subNewSlip("7", "4901234567894", "3")
         subKey(frm, Keys.F8)
@@ -122,13 +122,13 @@ Public Class JobTests
         Assert.Equal(" F12実行で、この伝票を削除します。", frm.CntFP.mcntFPstrMsg)
         subKey(frm, Keys.F12)
         Assert.Equal("伝票番号 :   7 を削除しました。", frm.CntFP.mcntFPstrMsg)
-        Assert.Equal(0L, CLng(subSQL("SELECT count(*) FROM tnatz")))
+        Assert.Equal(0L, CLng(fncSQL("SELECT count(*) FROM tnatz")))
     End Sub
 
-    <Fact> Public Sub J08_伝票検索で選んだ伝票をそのSEQで読む()
+    <Fact> Public Sub 伝票検索で選んだ伝票をそのSEQで読む()
         Dim frm As frmYA0703 = fncStart()
         subNewSlip("8", "4901234567894", "3")
-        subSQL("INSERT INTO tnatz (kaisya, tenpo, kubn, htno, denp, seq, line, jan, kosu, tanto, sdate) VALUES (1, 1, 1, 1, 8, 2, 1, 4901234567801, 9, 2, 20261201)")
+        fncSQL("INSERT INTO tnatz (kaisya, tenpo, kubn, htno, denp, seq, line, jan, kosu, tanto, sdate) VALUES (1, 1, 1, 1, 8, 2, 1, 4901234567801, 9, 2, 20261201)")
         gdicAnswer(GetType(FrmDENP_Get.frmDENP_Get)) = Sub(f) subChoose(f, 3, "2")
         subKey(frm, Keys.F7)
         frm.txtTenpo.Text = "1"
@@ -140,7 +140,7 @@ Public Class JobTests
         Assert.Equal(2, gobjTNATZ.mudtKey.intSEQ)
     End Sub
 
-    <Fact> Public Sub J09_中止で入力中の伝票を捨てる()
+    <Fact> Public Sub 中止で入力中の伝票を捨てる()
         Dim frm As frmYA0703 = fncStart()
         subHeader()
         subLine(0, "4901234567894", "3")
@@ -149,10 +149,10 @@ Public Class JobTests
         Assert.True(frm.txtTenpo.Enabled)
         Assert.True(frm.CntFP.mcntFPintF_FUNC(6))
         Assert.Equal("0", frm.lblTkosu.Text)
-        Assert.Equal(0L, CLng(subSQL("SELECT count(*) FROM tnatz")))
+        Assert.Equal(0L, CLng(fncSQL("SELECT count(*) FROM tnatz")))
     End Sub
 
-    <Fact> Public Sub J10_終了で担当者を共通設定に書き戻し接続を閉じる()
+    <Fact> Public Sub 終了で担当者を共通設定に書き戻し接続を閉じる()
         Dim frm As frmYA0703 = fncStart()
         Dim cnn As Npgsql.NpgsqlConnection = gobjCommDB.mcnnMate
         glngIni担当者 = 2
@@ -162,7 +162,7 @@ Public Class JobTests
         Assert.Contains("<Xml担当者>2</Xml担当者>", IO.File.ReadAllText(IO.Path.Combine(gstrAPL_PATH, "INI", "共通設定.xml")))
     End Sub
 
-    <Fact> Public Sub J11_担当者変更はパスワードが合うまで検索し直す()
+    <Fact> Public Sub 担当者変更はパスワードが合うまで検索し直す()
         Dim frm As frmYA0703 = fncStart()
         Dim intCount As Integer = 0
         gdicAnswer(GetType(FrmMs_Get.frmMs_Get)) = Sub(f)
@@ -183,7 +183,7 @@ Public Class JobTests
         Assert.Equal(2L, glngIni担当者)
     End Sub
 
-    <Fact> Public Sub J12_画面設定を保存し読み直して反映する()
+    <Fact> Public Sub 画面設定を保存し読み直して反映する()
         Dim frm As frmYA0703 = fncStart()
         gdicAnswer(GetType(frmYA0703_設定)) = Sub(f)
                                                  Dim dlg As frmYA0703_設定 = CType(f, frmYA0703_設定)
@@ -198,7 +198,7 @@ Public Class JobTests
         Assert.Contains("<Xml棚番号>棚番:,0001,0000,0002,0001,00001,      77,", IO.File.ReadAllText(IO.Path.Combine(gstrAPL_PATH, "INI", "YA0703_棚卸入力.xml")))
     End Sub
 
-    <Fact> Public Sub J13_店舗と担当者を検索とコンボで選ぶ()
+    <Fact> Public Sub 店舗と担当者を検索とコンボで選ぶ()
         Dim frm As frmYA0703 = fncStart()
         gdicAnswer(GetType(FrmMs_Get.frmMs_Get)) = Sub(f) subChoose(f, 0, "2")
         subKey(frm.txtTenpo, Keys.Home)
@@ -213,7 +213,7 @@ Public Class JobTests
         Assert.Equal("未登録", frm.lblTenpoNM.Text)
     End Sub
 
-    <Fact> Public Sub J14_カレンダーで日付を選ぶ()
+    <Fact> Public Sub カレンダーで日付を選ぶ()
         Dim frm As frmYA0703 = fncStart()
         gdicAnswer(GetType(FrmMCalender.frmMCalender)) = Sub(f)
                                                              fncFind(Of MonthCalendar)(f).SetDate(#12/1/2026#)
@@ -223,7 +223,7 @@ Public Class JobTests
         Assert.Equal("2026/12/01", frm.txtSDate.Text)
     End Sub
 
-    <Fact> Public Sub J15_商品検索の複数選択で明細を足す()
+    <Fact> Public Sub 商品検索の複数選択で明細を足す()
         Dim frm As frmYA0703 = fncStart()
         gblnMultiSelect = True
         subHeader()
@@ -237,7 +237,7 @@ Public Class JobTests
         Assert.Equal("*", frm.mrsMEISAI.RowHeaders(3, 0, 0).Caption)
     End Sub
 
-    <Fact> Public Sub J16_Shiftで2頁目_項目とセルのガイド()
+    <Fact> Public Sub Shiftで2頁目_項目とセルのガイド()
         Dim frm As frmYA0703 = fncStart()
         subKey(frm, Keys.ShiftKey)
         Assert.Contains(frm.CntFP.Controls.OfType(Of Control).SelectMany(Function(c) c.Controls.OfType(Of Control).Concat({c})), Function(c) c.Visible AndAlso c.Text = "担当者")

@@ -64,15 +64,15 @@ Public Class RuleTests
 
     <Fact> Public Sub セット展開_構成商品が無ければ何も書かない_名称はバイト数で切る()
         Dim frm As frmYA0703 = fncStart()
-        subSQL("INSERT INTO syohn (kaisya, tenpo, cd, nm, bumon, setkub, color) VALUES (1, 1, 7701, '壊れセット', 20, 1, ''), (1, 1, 7702, '長色名', 20, 0, 'ライトブルー系')")
-        subSQL("INSERT INTO setmf (kaisya, tenpo, cd, gyo, jan, kosu) VALUES (1, 1, 7701, 1, 7799, 1)")
+        fncSQL("INSERT INTO syohn (kaisya, tenpo, cd, nm, bumon, setkub, color) VALUES (1, 1, 7701, '壊れセット', 20, 1, ''), (1, 1, 7702, '長色名', 20, 0, 'ライトブルー系')")
+        fncSQL("INSERT INTO setmf (kaisya, tenpo, cd, gyo, jan, kosu) VALUES (1, 1, 7701, 1, 7799, 1)")
         subNewSlip("", "7701", "2")
         Assert.Equal("実行時のデータチェックで失敗しました。 処理を中止します。", glstMsg.Last)
-        Assert.Equal(0L, CLng(subSQL("SELECT count(*) FROM tnatz")))
+        Assert.Equal(0L, CLng(fncSQL("SELECT count(*) FROM tnatz")))
         subKey(frm, Keys.F3)
         gblnColorNameType = True
         subNewSlip("", "7702", "1")
-        Assert.Equal("ライトブル", subSQL("SELECT coloname FROM tnatz"))
+        Assert.Equal("ライトブル", fncSQL("SELECT coloname FROM tnatz"))
     End Sub
 
     <Fact> Public Sub 変更_キーが変われば付け替え_付け替え先が在れば中止()
@@ -88,7 +88,7 @@ Public Class RuleTests
         frm.txtDenp.Text = "13"
         subKey(frm, Keys.F12)
         Assert.Equal("伝票番号 :   13 を変更登録しました。", frm.CntFP.mcntFPstrMsg)
-        Assert.Equal("12:1:1 13:1:3", subSQL("SELECT string_agg(denp || ':' || seq || ':' || n, ' ' ORDER BY denp) FROM (SELECT denp, seq, count(*) n FROM tnatz GROUP BY denp, seq) x"))
+        Assert.Equal("12:1:1 13:1:3", fncSQL("SELECT string_agg(denp || ':' || seq || ':' || n, ' ' ORDER BY denp) FROM (SELECT denp, seq, count(*) n FROM tnatz GROUP BY denp, seq) x"))
     End Sub
 
     <Fact> Public Sub 伝票の件数_0件と複数件は読まない()
@@ -97,7 +97,7 @@ Public Class RuleTests
         frm.txtTenpo.Text = "1" : frm.txtDenp.Text = "21"
         subKey(frm.txtDenp, Keys.Enter)
         Assert.Equal("この棚卸伝票はありません。" & vbCrLf & "処理を中止します", glstMsg.Last)
-        subSQL("INSERT INTO tnatz (kaisya, tenpo, kubn, htno, denp, seq, line, jan) VALUES (1, 1, 1, 1, 21, 1, 1, 1001), (1, 1, 1, 1, 21, 2, 1, 1001)")
+        fncSQL("INSERT INTO tnatz (kaisya, tenpo, kubn, htno, denp, seq, line, jan) VALUES (1, 1, 1, 1, 21, 1, 1, 1001), (1, 1, 1, 1, 21, 2, 1, 1001)")
         subKey(frm.txtDenp, Keys.Enter)
         Assert.StartsWith("この棚卸伝票は複数あります。", glstMsg.Last)
         Assert.Equal(0, frm.mrsMEISAI.MaxMRows)
@@ -123,7 +123,7 @@ Public Class RuleTests
     <Fact> Public Sub Fキーは有効な時だけ_変更パスワード違いは新規のまま_日付エラーで留まる()
         Dim frm As frmYA0703 = fncStart()
         subKey(frm, Keys.F12)
-        Assert.Equal(0L, CLng(subSQL("SELECT count(*) FROM tnatz")))
+        Assert.Equal(0L, CLng(fncSQL("SELECT count(*) FROM tnatz")))
         Assert.Empty(glstMsg)
         gintIni伝票変更Pass = 1
         gdicAnswer(GetType(FrmPassWard.frmPassW)) = Sub(f) subPass(f, "1111")

@@ -13,7 +13,7 @@ Module modTest
     ' DB の伝票と採番を空にし、共通設定を元に戻して単独起動する
     Public Function fncStart() As frmYA0703
         subRestoreIni()
-        subSQL("DELETE FROM tnatz; UPDATE saiban SET no = 0; DELETE FROM setmf WHERE cd >= 7700 AND cd < 7800;" & _
+        fncSQL("DELETE FROM tnatz; UPDATE saiban SET no = 0; DELETE FROM setmf WHERE cd >= 7700 AND cd < 7800;" & _
                " DELETE FROM syohn WHERE cd >= 7700 AND cd < 7800")
         glstMsg.Clear()
         gstrMsgButton = ""
@@ -157,7 +157,7 @@ Module modTest
     End Sub
 
     ' SQL の実行 (テストデータの準備)。結果の最初の値を返す
-    Public Function subSQL(ByVal strSQL As String) As Object
+    Public Function fncSQL(ByVal strSQL As String) As Object
         Using cnn As New Npgsql.NpgsqlConnection("Host=localhost;Database=ya0703;Username=ya0703;Password=ya0703")
             cnn.Open()
             Using cmd As New Npgsql.NpgsqlCommand(strSQL, cnn)

@@ -510,13 +510,13 @@ Public Class frmYA0703
                                         False, _
                                         System.Text.Encoding.Default)
         Dim objSerializer As New System.Xml.Serialization.XmlSerializer(GetType(XmlData))
-        mXml画面定義.Xml店舗 = fncMake1Line(gudt項目Data(2))
-        mXml画面定義.Xml担当者 = fncMake1Line(gudt項目Data(3))
-        mXml画面定義.Xml棚番号 = fncMake1Line(gudt項目Data(4))
-        mXml画面定義.Xml端末番号 = fncMake1Line(gudt項目Data(5))
-        mXml画面定義.Xml棚卸日付 = fncMake1Line(gudt項目Data(6))
-        mXml画面定義.Xml棚卸時間 = fncMake1Line(gudt項目Data(7))
-        mXml画面定義.Xml伝票番号 = fncMake1Line(gudt項目Data(8))
+        mXml画面定義.Xml店舗 = fncMake1Line(gudt項目Data(KeyCtrl.店舗))
+        mXml画面定義.Xml担当者 = fncMake1Line(gudt項目Data(KeyCtrl.担当者))
+        mXml画面定義.Xml棚番号 = fncMake1Line(gudt項目Data(KeyCtrl.棚番号))
+        mXml画面定義.Xml端末番号 = fncMake1Line(gudt項目Data(KeyCtrl.端末番号))
+        mXml画面定義.Xml棚卸日付 = fncMake1Line(gudt項目Data(KeyCtrl.棚卸日付))
+        mXml画面定義.Xml棚卸時間 = fncMake1Line(gudt項目Data(KeyCtrl.棚卸時間))
+        mXml画面定義.Xml伝票番号 = fncMake1Line(gudt項目Data(KeyCtrl.伝票番号))
         'シリアル化して出力
         objSerializer.Serialize(strmXML, mXml画面定義)
         'ファイルを閉じる
@@ -1136,25 +1136,25 @@ Public Class frmYA0703
         Dim strArr() As String
 
         strArr = Split(mXml画面定義.Xml店舗, ",")
-        Call sub各項目定義変換処理(strArr, 2)
+        Call sub各項目定義変換処理(strArr, KeyCtrl.店舗)
 
         strArr = Split(mXml画面定義.Xml担当者, ",")
-        Call sub各項目定義変換処理(strArr, 3)
+        Call sub各項目定義変換処理(strArr, KeyCtrl.担当者)
 
         strArr = Split(mXml画面定義.Xml棚番号, ",")
-        Call sub各項目定義変換処理(strArr, 4)
+        Call sub各項目定義変換処理(strArr, KeyCtrl.棚番号)
 
         strArr = Split(mXml画面定義.Xml端末番号, ",")
-        Call sub各項目定義変換処理(strArr, 5)
+        Call sub各項目定義変換処理(strArr, KeyCtrl.端末番号)
 
         strArr = Split(mXml画面定義.Xml棚卸日付, ",")
-        Call sub各項目定義変換処理(strArr, 6)
+        Call sub各項目定義変換処理(strArr, KeyCtrl.棚卸日付)
 
         strArr = Split(mXml画面定義.Xml棚卸時間, ",")
-        Call sub各項目定義変換処理(strArr, 7)
+        Call sub各項目定義変換処理(strArr, KeyCtrl.棚卸時間)
 
         strArr = Split(mXml画面定義.Xml伝票番号, ",")
-        Call sub各項目定義変換処理(strArr, 8)
+        Call sub各項目定義変換処理(strArr, KeyCtrl.伝票番号)
 
     End Sub
 
@@ -1181,13 +1181,13 @@ Public Class frmYA0703
         ' Label項目の設定
         With Me
             ' 表示する項目か無条件設定手法を選択
-            subSet画面項目属性(2, .lblTenpoCD, .txtTenpo, .lblTenpoNM)
-            subSet画面項目属性(3, .lblTantoCD, .txtTanto, .lblTantoNM)
-            subSet画面項目属性(4, .lblTana, .txtTana)
-            subSet画面項目属性(5, .lblTanmatu, .txtTanmatu)
-            subSet画面項目属性(6, .lblSDate, .txtSDate)
-            subSet画面項目属性(7, .lblSTime, .txtSTime)
-            subSet画面項目属性(8, .lblDenp, .txtDenp)
+            subSet画面項目属性(KeyCtrl.店舗, .lblTenpoCD, .txtTenpo, .lblTenpoNM)
+            subSet画面項目属性(KeyCtrl.担当者, .lblTantoCD, .txtTanto, .lblTantoNM)
+            subSet画面項目属性(KeyCtrl.棚番号, .lblTana, .txtTana)
+            subSet画面項目属性(KeyCtrl.端末番号, .lblTanmatu, .txtTanmatu)
+            subSet画面項目属性(KeyCtrl.棚卸日付, .lblSDate, .txtSDate)
+            subSet画面項目属性(KeyCtrl.棚卸時間, .lblSTime, .txtSTime)
+            subSet画面項目属性(KeyCtrl.伝票番号, .lblDenp, .txtDenp)
         End With
     End Sub
 

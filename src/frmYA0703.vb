@@ -1063,7 +1063,7 @@ Public Class frmYA0703
             ' 交互色変え
             .AlternateMRowColor = True   ' 任意の行の背景色を変える
             .MRowColorPattern = New System.Drawing.Color() _
-            {Color.White, Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))}
+            {Color.White, Color.FromArgb(192, 255, 255)}
 
 
             ' Enter leaves edit mode and moves to the next item.
@@ -1163,16 +1163,15 @@ Public Class frmYA0703
         ' Parts 1 to 5 convert implicitly to Integer, so a non-numeric part or fewer than nine
         ' parts throws. At start-up the caller turns that into an exit. Trim removes the padding
         ' added to the default by fncMake1Line.
-        Dim i As Integer = intI
-        gudt項目Data(i).strName = strData(0)
-        gudt項目Data(i).intLevel = strData(1)
-        gudt項目Data(i).intInit = strData(2)
-        gudt項目Data(i).intIndex = strData(3)
-        gudt項目Data(i).intTabStop = strData(4)
-        gudt項目Data(i).intFocus = strData(5)
-        gudt項目Data(i).strNewSet = strData(6).Trim
-        gudt項目Data(i).strMemo1 = strData(7).Trim.TrimEnd
-        gudt項目Data(i).strMemo2 = strData(8).TrimEnd
+        gudt項目Data(intI).strName = strData(0)
+        gudt項目Data(intI).intLevel = strData(1)
+        gudt項目Data(intI).intInit = strData(2)
+        gudt項目Data(intI).intIndex = strData(3)
+        gudt項目Data(intI).intTabStop = strData(4)
+        gudt項目Data(intI).intFocus = strData(5)
+        gudt項目Data(intI).strNewSet = strData(6).Trim
+        gudt項目Data(intI).strMemo1 = strData(7).Trim.TrimEnd
+        gudt項目Data(intI).strMemo2 = strData(8).TrimEnd
 
     End Sub
 
@@ -1210,8 +1209,7 @@ Public Class frmYA0703
         '***************************************
         '項目の表示属性設定
         '***************************************
-        Dim i As Integer = intI
-        If gudt項目Data(i).intLevel > 0 Then
+        If gudt項目Data(intI).intLevel > 0 Then
             ' 項目非表示ならば表示属性なし 
             With Me
                 If lbl項目名 IsNot Nothing Then lbl項目名.Visible = True
@@ -1225,12 +1223,12 @@ Public Class frmYA0703
                 ' Label項目の設定
 
                 '' 項目名称
-                If lbl項目名 IsNot Nothing Then lbl項目名.Text = Trim(gudt項目Data(i).strName)
+                If lbl項目名 IsNot Nothing Then lbl項目名.Text = Trim(gudt項目Data(intI).strName)
 
                 ' テキスト項目設定
-                NnsTxt.TabIndex = gudt項目Data(i).intIndex
+                NnsTxt.TabIndex = gudt項目Data(intI).intIndex
                 ' Tab order and tab stop come from the settings file, not the designer.
-                NnsTxt.TabStop = (gudt項目Data(i).intTabStop <> 0)
+                NnsTxt.TabStop = (gudt項目Data(intI).intTabStop <> 0)
                 If lblコメント IsNot Nothing Then lblコメント.Visible = True
             End With
         End If
@@ -2186,60 +2184,59 @@ Public Class frmYA0703
         mrsMEISAI.MaxMRows = intM_Raed_Max + 1
         For i = 1 To intM_Raed_Max
             ii = i - 1
-            Dim intIndex As Integer = i
             ReDim gobjSYOHN.mudtSYOHN(0)
             gobjSYOHN.mudtSYOHN(0).mintKAISYA = gintIni会社
             gobjSYOHN.mudtSYOHN(0).mintTENPO = udtkey.intTENPO
-            gobjSYOHN.mudtSYOHN(0).mlngCD = gudtMeisai(intIndex).lngJAN
+            gobjSYOHN.mudtSYOHN(0).mlngCD = gudtMeisai(i).lngJAN
 
             ' Each line's product is read again for its current name and stock. When the lookup
             ' fails, the name saved with the slip is kept.
             If gobjSYOHN.fnc商品_get Then
-                gudtMeisai(intIndex).strNAME = gobjSYOHN.mudtSYOHN(0).mstrNM
-                mrsMEISAI(ii, "JAN_NM").Value = gudtMeisai(intIndex).strNAME
+                gudtMeisai(i).strNAME = gobjSYOHN.mudtSYOHN(0).mstrNM
+                mrsMEISAI(ii, "JAN_NM").Value = gudtMeisai(i).strNAME
                 mrsMEISAI(ii, "ZAIKO").Value = gobjSYOHN.mudtSYOHN(0).mdecZKOSU
             End If
 
             If gblnColorNameType Then
-                gudtMeisai(intIndex).strCOLONAME = _
+                gudtMeisai(i).strCOLONAME = _
                     gobjSYOHN.mudtSYOHN(0).mstrCOLOR
 
             Else
-                gudtMeisai(intIndex).strCOLONAME = _
-                    fncGetNM_MyTable(gdtbCOLOR, gudtMeisai(intIndex).intCOLONO)
+                gudtMeisai(i).strCOLONAME = _
+                    fncGetNM_MyTable(gdtbCOLOR, gudtMeisai(i).intCOLONO)
 
             End If
             If gblnSizeNameType Then
-                gudtMeisai(intIndex).strSIZENAME = _
+                gudtMeisai(i).strSIZENAME = _
                     gobjSYOHN.mudtSYOHN(0).mstrSSIZE
 
             Else
-                gudtMeisai(intIndex).strSIZENAME = _
-                    fncGetSIZE_NM(6, gudtMeisai(intIndex).intSIZENO)
+                gudtMeisai(i).strSIZENAME = _
+                    fncGetSIZE_NM(6, gudtMeisai(i).intSIZENO)
 
             End If
 
-            mrsMEISAI(ii, "JAN").Value = gudtMeisai(intIndex).lngJAN
-            mrsMEISAI(ii, "HINBAN").Value = gudtMeisai(intIndex).strHINBAN
-            mrsMEISAI(ii, "SIZE_A").Value = gudtMeisai(intIndex).strSIZENAME
-            mrsMEISAI(ii, "COLOR").Value = gudtMeisai(intIndex).strCOLONAME
+            mrsMEISAI(ii, "JAN").Value = gudtMeisai(i).lngJAN
+            mrsMEISAI(ii, "HINBAN").Value = gudtMeisai(i).strHINBAN
+            mrsMEISAI(ii, "SIZE_A").Value = gudtMeisai(i).strSIZENAME
+            mrsMEISAI(ii, "COLOR").Value = gudtMeisai(i).strCOLONAME
 
-            mrsMEISAI(ii, "ITEM").Value = fncGetNM_MyTable(gdtbBUMON, gudtMeisai(intIndex).intBUMON)
+            mrsMEISAI(ii, "ITEM").Value = fncGetNM_MyTable(gdtbBUMON, gudtMeisai(i).intBUMON)
 
-            mrsMEISAI(ii, "KOSU").Value = gudtMeisai(intIndex).decKOSU
-            mrsMEISAI(ii, "DKIN").Value = gudtMeisai(intIndex).decDKIN
-            mrsMEISAI(ii, "UKIN").Value = gudtMeisai(intIndex).decUKIN
-            If gudtMeisai(intIndex).intTNAERR <> 0 Then
+            mrsMEISAI(ii, "KOSU").Value = gudtMeisai(i).decKOSU
+            mrsMEISAI(ii, "DKIN").Value = gudtMeisai(i).decDKIN
+            mrsMEISAI(ii, "UKIN").Value = gudtMeisai(i).decUKIN
+            If gudtMeisai(i).intTNAERR <> 0 Then
                 ' Lines saved with an error flag are shown in orange until a valid code is
                 ' entered; see fncCheckSet_MrsValue.
                 mrsMEISAI.MRows(ii).BackColor = Color.Orange
             End If
             ' Saved prices become the reference values, so unchanged prices keep their saved
             ' tax-included amounts.
-            gudtIniValue(i).decDKIN = gudtMeisai(intIndex).decDKIN
-            gudtIniValue(i).decDKINS = gudtMeisai(intIndex).decDKINS
-            gudtIniValue(i).decUKIN = gudtMeisai(intIndex).decUKIN
-            gudtIniValue(i).decUKINS = gudtMeisai(intIndex).decUKINS
+            gudtIniValue(i).decDKIN = gudtMeisai(i).decDKIN
+            gudtIniValue(i).decDKINS = gudtMeisai(i).decDKINS
+            gudtIniValue(i).decUKIN = gudtMeisai(i).decUKIN
+            gudtIniValue(i).decUKINS = gudtMeisai(i).decUKINS
 
         Next
         '------------------------------------------------------------------
@@ -2252,15 +2249,13 @@ Public Class frmYA0703
     Private Sub subTotal_Mrs()
         Dim dec金額 As Decimal
         dec金額 = 0
-        Dim i, ii As Integer
+        Dim i As Integer
         ' Stops before the input row. Checked (deleted) lines are not counted.
         For i = 0 To mrsMEISAI.MaxMRows - 2
-            ii = i + 1
 
             ' 取消チェックの無い行の数量を合計
-            Dim intIndex As Integer = ii
             If CInt(mrsMEISAI(i, "chkDelete").Value) = 0 Then
-                dec金額 += gudtMeisai(intIndex).decKOSU
+                dec金額 += gudtMeisai(i + 1).decKOSU
             End If
         Next
         With Me
@@ -2275,7 +2270,6 @@ Public Class frmYA0703
         Dim intRes As Integer = 0
         Dim lstBara As New List(Of clsTNAT.ClsTNAT.Data_M)
         Dim intMaxLen As Integer = 10
-        Dim strWork As String
 
         With gobjTNATZ
             .mudtKey.intKAISYA = gintIni会社
@@ -2306,11 +2300,9 @@ Public Class frmYA0703
                 End If
 
                 ' カラー・サイズ名称を最大バイト数に切り詰め
-                strWork = gudtMeisai(intNo).strCOLONAME
                 ' Colour and size names are cut to intMaxLen bytes, 10, before storing.
-                gudtMeisai(intNo).strCOLONAME = fncTrimByteSize(strWork, intMaxLen)
-                strWork = gudtMeisai(intNo).strSIZENAME
-                gudtMeisai(intNo).strSIZENAME = fncTrimByteSize(strWork, intMaxLen)
+                gudtMeisai(intNo).strCOLONAME = fncTrimByteSize(gudtMeisai(intNo).strCOLONAME, intMaxLen)
+                gudtMeisai(intNo).strSIZENAME = fncTrimByteSize(gudtMeisai(intNo).strSIZENAME, intMaxLen)
                 ' Date and time are refreshed from the header for every line at execution, so
                 ' header edits made after lines were entered still apply.
                 gudtMeisai(intNo).intSDATE = fncCheck_CInt(txtSDate.Text)

@@ -26,8 +26,7 @@ Namespace clsSYOHN
 
         ' mudtSYOHN(0) の会社・店舗・コードで読込み
         Public Function fnc商品_get() As Boolean
-            Dim udt = mudtSYOHN(0)
-            Return fncSelect1(mcnn, "syohn WHERE kaisya=@p0 AND tenpo=@p1 AND cd=@p2", 4, mudtSYOHN(0), udt.mintKAISYA, udt.mintTENPO, udt.mlngCD)
+            Return fncSelect1(mcnn, "syohn WHERE kaisya=@p0 AND tenpo=@p1 AND cd=@p2", 4, mudtSYOHN(0), mudtSYOHN(0).mintKAISYA, mudtSYOHN(0).mintTENPO, mudtSYOHN(0).mlngCD)
         End Function
 
         Public Sub sub商品_Clear_All()
